@@ -34,6 +34,7 @@ Public Class Form1Tests
 
     <Test>
     Public Sub Start_OpensForm1WithItsButtons()
+        ' The program's own Main opens the only form left open, which the timer reads and closes.
         LeaFixForm.Close()
         Dim LeaFixTitle = ""
         Dim LeaFixButtons As New List(Of String)
