@@ -69,7 +69,7 @@ Public Class Form1
             ' through this object.
             LeaFixReg = GetObject("winmgmts:root/default:StdRegProv")
         Catch ex As Exception
-            MsgBox("TalneRex is unable to access WMI on your computer.  This is normally caused by a corrupt WMI repository.  Please read the top of the FAQ on the download page for more details.", 48)
+            MsgBox("TalneRex is unable to access WMI on your computer.  This is normally caused by a corrupt WMI repository.  Please read the top of the FAQ on the download page for more details.", MsgBoxStyle.Exclamation)
             Close()
         Finally
         End Try
@@ -97,8 +97,7 @@ Public Class Form1
                 LeaFixMsg = LeaFixMsg & vbNewLine & LeaFixNicDesc(LeaFixNicCount)
             Next
         End If
-        ' 64 shows the information icon and 48 shows the exclamation icon.
-        LeaFixMsg = MsgBox(LeaFixMsg, 64, "TalneRex")
+        LeaFixMsg = MsgBox(LeaFixMsg, MsgBoxStyle.Information, "TalneRex")
     End Sub
 
     Private Sub LeaFixInstallButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LeaFixInstallButton.Click
@@ -107,7 +106,7 @@ Public Class Form1
         ' install writes all interfaces again.
         If LeaFixInstalled = LeaFixAckCount Then
             LeaFixMsg = "TalneRex is already installed on this computer."
-            LeaFixMsg = MsgBox(LeaFixMsg, 48, "TalneRex")
+            LeaFixMsg = MsgBox(LeaFixMsg, MsgBoxStyle.Exclamation, "TalneRex")
         Else
             For Each LeaFixAckAdapter In LeaFixAckKeys
                 LeaFixErrCheck = LeaFixReg.SetDwordValue(HKEY_LOCAL_MACHINE, "SYSTEM\CurrentControlSet\Services\Tcpip\Parameters\Interfaces\" & LeaFixAckAdapter, "TcpAckFrequency", "1")
@@ -117,10 +116,10 @@ Public Class Form1
             CheckFix(LeaFixInstalled, LeaFixDescValue, LeaFixAckCount)
             If LeaFixInstalled = LeaFixAckCount Then
                 LeaFixMsg = "TalneRex has been installed successfully." & vbNewLine & vbNewLine & "You must restart your computer for the changes to take effect." & vbNewLine & "Alternatively, you can disable and re-enable your network card."
-                LeaFixMsg = MsgBox(LeaFixMsg, 64, "TalneRex")
+                LeaFixMsg = MsgBox(LeaFixMsg, MsgBoxStyle.Information, "TalneRex")
             Else
                 LeaFixMsg = "TalneRex could not be installed.  Please ensure that your Windows account has Administrator rights." & vbNewLine & vbNewLine & "If you are using Windows Vista or Windows 7 and your computer has User Account Control enabled, you need to rerun this application by right-clicking it and choosing Run as Administrator (your user account will still need to have Administrator rights)."
-                LeaFixMsg = MsgBox(LeaFixMsg, 48, "TalneRex")
+                LeaFixMsg = MsgBox(LeaFixMsg, MsgBoxStyle.Exclamation, "TalneRex")
             End If
         End If
     End Sub
@@ -129,7 +128,7 @@ Public Class Form1
         CheckFix(LeaFixInstalled, LeaFixDescValue, LeaFixAckCount)
         If LeaFixInstalled = 0 Then
             LeaFixMsg = "TalneRex is not installed on this computer."
-            LeaFixMsg = MsgBox(LeaFixMsg, 48, "TalneRex")
+            LeaFixMsg = MsgBox(LeaFixMsg, MsgBoxStyle.Exclamation, "TalneRex")
         Else
             For Each LeaFixAckAdapter In LeaFixAckKeys
                 LeaFixErrCheck = LeaFixReg.DeleteValue(HKEY_LOCAL_MACHINE, "SYSTEM\CurrentControlSet\Services\Tcpip\Parameters\Interfaces\" & LeaFixAckAdapter, "TcpAckFrequency")
@@ -138,10 +137,10 @@ Public Class Form1
             CheckFix(LeaFixInstalled, LeaFixDescValue, LeaFixAckCount)
             If LeaFixInstalled = 0 Then
                 LeaFixMsg = "TalneRex has been removed successfully." & vbNewLine & vbNewLine & "You must restart your computer for the changes to take effect." & vbNewLine & "Alternatively, you can disable and re-enable your network card."
-                LeaFixMsg = MsgBox(LeaFixMsg, 64, "TalneRex")
+                LeaFixMsg = MsgBox(LeaFixMsg, MsgBoxStyle.Information, "TalneRex")
             Else
                 LeaFixMsg = "TalneRex could not be removed.  Please ensure that your Windows account has Administrator rights." & vbNewLine & vbNewLine & "If you are using Windows Vista or Windows 7 and your computer has User Account Control enabled, you need to rerun this application by right-clicking it and choosing Run as Administrator (your user account will still need to have Administrator rights)."
-                LeaFixMsg = MsgBox(LeaFixMsg, 48, "TalneRex")
+                LeaFixMsg = MsgBox(LeaFixMsg, MsgBoxStyle.Exclamation, "TalneRex")
             End If
         End If
     End Sub
