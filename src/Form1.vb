@@ -25,7 +25,7 @@ Public Class Form1
     ''' fields, so the counts land in form state. LeaFixAckCount counts all interface keys, while
     ''' LeaFixInstalled counts those whose TcpAckFrequency is 1.
     ''' </summary>
-    Function CheckFix(ByRef LeaFixInstalled, ByRef LeaFixDescValue, ByRef LeaFixAckCount)
+    Sub CheckFix(ByRef LeaFixInstalled, ByRef LeaFixDescValue, ByRef LeaFixAckCount)
         On Error Resume Next
         LeaFixReg.EnumKey(HKEY_LOCAL_MACHINE, "SYSTEM\CurrentControlSet\Services\Tcpip\Parameters\Interfaces\", LeaFixAckKeys)
         LeaFixReg.EnumKey(HKEY_LOCAL_MACHINE, "SOFTWARE\Microsoft\Windows NT\CurrentVersion\NetworkCards\", LeaFixNicList)
@@ -60,10 +60,10 @@ Public Class Form1
                 Next
             End If
         Next
-    End Function
+    End Sub
 
 
-    Private Function Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' StdRegProv in root/default exposes the registry, and every later read and write goes
             ' through this object.
@@ -71,10 +71,8 @@ Public Class Form1
         Catch ex As Exception
             MsgBox("TalneRex is unable to access WMI on your computer.  This is normally caused by a corrupt WMI repository.  Please read the top of the FAQ on the download page for more details.", MsgBoxStyle.Exclamation)
             Close()
-        Finally
         End Try
-        Return LeaFixReg
-    End Function
+    End Sub
 
     Private Sub LeaFixCheckerButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LeaFixCheckerButton.Click
         CheckFix(LeaFixInstalled, LeaFixDescValue, LeaFixAckCount)
