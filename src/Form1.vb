@@ -107,7 +107,7 @@ Public Class Form1
             LeaFixMsg = MsgBox(LeaFixMsg, MsgBoxStyle.Exclamation, "TalneRex")
         Else
             For Each LeaFixAckAdapter In LeaFixAckKeys
-                LeaFixErrCheck = LeaFixReg.SetDwordValue(HKEY_LOCAL_MACHINE, "SYSTEM\CurrentControlSet\Services\Tcpip\Parameters\Interfaces\" & LeaFixAckAdapter, "TcpAckFrequency", "1")
+                LeaFixErrCheck = LeaFixReg.SetDWORDValue(HKEY_LOCAL_MACHINE, "SYSTEM\CurrentControlSet\Services\Tcpip\Parameters\Interfaces\" & LeaFixAckAdapter, "TcpAckFrequency", 1)
             Next
             ' Reading the values again confirms the writes. A mismatch means some write did not
             ' apply, which the message below attributes to missing Administrator rights.
