@@ -85,7 +85,7 @@ Public Class Form1
             Else
                 LeaFixMsg = LeaFixMsg & "interfaces." & vbNewLine
             End If
-            For LeaFixNicCount As Object = 1 To LeaFixInstalled
+            For LeaFixNicCount As Integer = 1 To LeaFixInstalled
                 ' Missing descriptions become a bare newline so that the next test skips them and
                 ' adds no blank entry.
                 If LeaFixNicDesc(LeaFixNicCount) = "" Or _
