@@ -144,7 +144,6 @@ Public Class Form1
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim LeaFixWeb As String = "http://www.draderen.com"
-        System.Diagnostics.Process.Start(LeaFixWeb)
+        System.Diagnostics.Process.Start("http://www.draderen.com")
     End Sub
 End Class
